@@ -24,7 +24,7 @@ Partial Public Class mobile_Obsalia_user_step3
     Private _uniqueIdentifierID As Integer
     Private _promotionID As Integer
 
-    Private _uploadRootDirectory As String = ConfigurationManager.AppSettings("UploadPath") & "Obsalia\"
+    Private _uploadRootDirectory As String = ConfigurationManager.AppSettings("UploadPath") & "Obsalia/"
     Private _membershipPresenter As MembershipPresenter
     Private _step3Presenter As Step3Presenter
 
@@ -449,13 +449,13 @@ Partial Public Class mobile_Obsalia_user_step3
                 Dim filesize As Integer = uploadControl.PostedFile.ContentLength
                 If filesize < 2100000 Then
 
-                    Dim userStr As String = Page.User.Identity.Name & "\" & CartID
+                    Dim userStr As String = Page.User.Identity.Name & "/" & CartID
                     Dim fileStr As String
 
                     fileStr = "Document " & docNumber.ToString & Path.GetExtension(uploadControl.FileName)
-                    If Not Directory.Exists(_uploadRootDirectory & userStr & "\") Then
-                        Directory.CreateDirectory(_uploadRootDirectory & userStr & "\")
-                        Dim di As New DirectoryInfo(_uploadRootDirectory & userStr & "\")
+                    If Not Directory.Exists(_uploadRootDirectory & userStr & "/") Then
+                        Directory.CreateDirectory(_uploadRootDirectory & userStr & "/")
+                        Dim di As New DirectoryInfo(_uploadRootDirectory & userStr & "/")
                         Dim aryFi As FileInfo() = di.GetFiles()
                         Dim fi As FileInfo
                         For Each fi In aryFi
@@ -463,9 +463,9 @@ Partial Public Class mobile_Obsalia_user_step3
                                 fi.Delete()
                             End If
                         Next
-                        uploadControl.SaveAs(_uploadRootDirectory & userStr & "\" & fileStr)
+                        uploadControl.SaveAs(_uploadRootDirectory & userStr & "/" & fileStr)
                     Else
-                        Dim di As New DirectoryInfo(_uploadRootDirectory & userStr & "\")
+                        Dim di As New DirectoryInfo(_uploadRootDirectory & userStr & "/")
                         Dim aryFi As FileInfo() = di.GetFiles()
                         Dim fi As FileInfo
                         For Each fi In aryFi
@@ -474,7 +474,7 @@ Partial Public Class mobile_Obsalia_user_step3
                             End If
                         Next
 
-                        uploadControl.SaveAs(_uploadRootDirectory & userStr & "\" & fileStr)
+                        uploadControl.SaveAs(_uploadRootDirectory & userStr & "/" & fileStr)
                     End If
 
                 Else
@@ -489,9 +489,9 @@ Partial Public Class mobile_Obsalia_user_step3
     End Sub
 
     Private Sub LoadFilesForRebate()
-        Dim userStr As String = Page.User.Identity.Name & "\" & CartID
-        If Directory.Exists(_uploadRootDirectory & userStr & "\") Then
-            Dim di As New DirectoryInfo(_uploadRootDirectory & userStr & "\")
+        Dim userStr As String = Page.User.Identity.Name & "/" & CartID
+        If Directory.Exists(_uploadRootDirectory & userStr & "/") Then
+            Dim di As New DirectoryInfo(_uploadRootDirectory & userStr & "/")
             flReceipt1.Visible = True
             lbtnReceipt1.Visible = False
             ibtnDeleteReceipt1.Visible = False
@@ -504,23 +504,23 @@ Partial Public Class mobile_Obsalia_user_step3
             For Each fi As FileInfo In di.GetFiles
                 If fi.FullName.Contains("Document 1") Then
                     lbtnReceipt1.Visible = True
-                    lbtnReceipt1.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "\" & fi.Name)
+                    lbtnReceipt1.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "/" & fi.Name)
                     ibtnDeleteReceipt1.Visible = True
-                    ibtnDeleteReceipt1.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "\" & fi.Name)
+                    ibtnDeleteReceipt1.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "/" & fi.Name)
                     flReceipt1.Visible = False
                 End If
                 If fi.FullName.Contains("Document 2") Then
                     lbtnReceipt2.Visible = True
-                    lbtnReceipt2.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "\" & fi.Name)
+                    lbtnReceipt2.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "/" & fi.Name)
                     ibtnDeleteReceipt2.Visible = True
-                    ibtnDeleteReceipt2.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "\" & fi.Name)
+                    ibtnDeleteReceipt2.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "/" & fi.Name)
                     flReceipt2.Visible = False
                 End If
                 If fi.FullName.Contains("Document 3") Then
                     lbtnReceipt3.Visible = True
-                    lbtnReceipt3.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "\" & fi.Name)
+                    lbtnReceipt3.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "/" & fi.Name)
                     ibtnDeleteReceipt3.Visible = True
-                    ibtnDeleteReceipt3.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "\" & fi.Name)
+                    ibtnDeleteReceipt3.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "/" & fi.Name)
                     flReceipt3.Visible = False
                 End If
             Next
