@@ -26,6 +26,8 @@
         </Triggers>
         <ContentTemplate>
             <h2>Step 3: How will you send your receipts?</h2>
+            <%-- The receipt rows start hidden. Mono keeps the markup's style and, after a postback, ignores a
+                 value equal to it: upper case keeps it apart from the "none" that the Fax and Mail choices set. --%>
             <table>
                 <tr>
                     <td id="tdOnline" runat="server" class="logobg">
@@ -33,35 +35,35 @@
                         <asp:LinkButton ID="lbtnOnline" runat="server" OnClick="lbtnOnline_Click">Upload your receipts here</asp:LinkButton>
                     </td>
                 </tr>
-                <tr id="trReceipt1" runat="server" style="display: none">
+                <tr id="trReceipt1" runat="server" style="display: NONE">
                     <td>Receipt 1:
                         <asp:FileUpload ID="flReceipt1" runat="server" />
                         <asp:LinkButton ID="lbtnReceipt1" runat="server" Visible="false" OnClick="accessFile">View receipt 1</asp:LinkButton>
                         <asp:ImageButton ID="ibtnDeleteReceipt1" runat="server" Visible="false" ImageUrl="~/delete.svg" AlternateText="Delete receipt 1" />
                     </td>
                 </tr>
-                <tr id="trReceipt2" runat="server" style="display: none">
+                <tr id="trReceipt2" runat="server" style="display: NONE">
                     <td>Receipt 2:
                         <asp:FileUpload ID="flReceipt2" runat="server" />
                         <asp:LinkButton ID="lbtnReceipt2" runat="server" Visible="false" OnClick="accessFile">View receipt 2</asp:LinkButton>
                         <asp:ImageButton ID="ibtnDeleteReceipt2" runat="server" Visible="false" ImageUrl="~/delete.svg" AlternateText="Delete receipt 2" />
                     </td>
                 </tr>
-                <tr id="trReceipt3" runat="server" style="display: none">
+                <tr id="trReceipt3" runat="server" style="display: NONE">
                     <td>Receipt 3:
                         <asp:FileUpload ID="flReceipt3" runat="server" />
                         <asp:LinkButton ID="lbtnReceipt3" runat="server" Visible="false" OnClick="accessFile">View receipt 3</asp:LinkButton>
                         <asp:ImageButton ID="ibtnDeleteReceipt3" runat="server" Visible="false" ImageUrl="~/delete.svg" AlternateText="Delete receipt 3" />
                     </td>
                 </tr>
-                <tr id="trReceipt4" runat="server" style="display: none">
+                <tr id="trReceipt4" runat="server" style="display: NONE">
                     <td>
                         <asp:Label ID="UploadStatusLabel1" runat="server" />
                         <asp:Label ID="UploadStatusLabel2" runat="server" />
                         <asp:Label ID="UploadStatusLabel3" runat="server" />
                     </td>
                 </tr>
-                <tr id="trReceipt5" runat="server" style="display: none">
+                <tr id="trReceipt5" runat="server" style="display: NONE">
                     <td><asp:Button ID="btnUpload" runat="server" Text="Upload" /></td>
                 </tr>
                 <tr>

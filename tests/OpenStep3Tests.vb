@@ -38,7 +38,7 @@ Public Class OpenStep3Tests
     End Sub
 
     <Fact>
-    Public Sub ChoosingOnlineShowsTheReceiptRowsAndEnablesSubmit()
+    Public Sub ChoosingOnlineShowsTheReceiptRowsAndEnablesSubmitAndMailHidesThemAgain()
         Dim browser As Browser = New Browser(_site).SignIn(_site.NewCart())
         Assert.Matches("disabled=""disabled"" id=""btnSubmit""", browser.Html)
 
@@ -48,6 +48,12 @@ Public Class OpenStep3Tests
         Assert.Matches("name=""hdOptIn"" value=""1""", browser.Html)
         Assert.DoesNotMatch("id=""trReceipt1"" style=""display:\s*none", browser.Html)
         Assert.Matches("<input type=""submit"" name=""btnSubmit"" value=""Submit"" id=""btnSubmit"" class=""michbtnbg roundedCorners""", browser.Html)
+
+        browser.Click("lbtnMail")
+
+        Assert.Matches("id=""tdMail"" class=""logobgsel""", browser.Html)
+        Assert.Matches("id=""tdOnline"" class=""logobg""", browser.Html)
+        Assert.Matches("id=""trReceipt1"" style=""display:\s*none", browser.Html)
     End Sub
 
 End Class
