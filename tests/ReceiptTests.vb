@@ -83,7 +83,7 @@ Public Class ReceiptTests
 
         Dim folder As String = $"App_Data/Uploads/Obsalia/user{cart}/{cart}/"
         Assert.Equal("/terms.aspx", browser.Location)
-        Assert.Equal($"1|U-{cart}|user{cart}|{folder}Document 1.pdf||{folder}Document 3.JPG", _site.Sql($"SELECT SubmitMethodID, UserID, CreateUser, UploadDocument1, UploadDocument2, UploadDocument3 FROM Carts WHERE CartID = {cart}"))
+        Assert.Equal($"1|U-{cart}|user{cart}|{folder}Document 1.pdf||{folder}Document 3.JPG", _site.SavedStep3(cart))
     End Sub
 
 End Class

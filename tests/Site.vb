@@ -56,6 +56,11 @@ Public Class SiteFixture
         Return Run("sqlite3", Path.Combine(Root, "App_Data", "rebate.db"), statement)
     End Function
 
+    ''' <summary>The cart's saved step-3 values: submit method (or "none"), user, creator and documents 1-3, joined by "|".</summary>
+    Public Function SavedStep3(ByVal cart As Integer) As String
+        Return Sql($"SELECT IFNULL(SubmitMethodID, 'none'), UserID, CreateUser, UploadDocument1, UploadDocument2, UploadDocument3 FROM Carts WHERE CartID = {cart}")
+    End Function
+
     ''' <summary>A new user "userN" with cart N of promotion 1, the cart's saved choice given or none.</summary>
     Public Function NewCart(Optional ByVal submitMethodID As String = "NULL") As Integer
         Dim cart As Integer = Threading.Interlocked.Increment(_lastCart)

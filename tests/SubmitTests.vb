@@ -10,10 +10,6 @@ Public Class SubmitTests
         _site = site
     End Sub
 
-    Private Function SavedStep3(ByVal cart As Integer) As String
-        Return _site.Sql($"SELECT IFNULL(SubmitMethodID, 'none'), UserID, CreateUser, UploadDocument1, UploadDocument2, UploadDocument3 FROM Carts WHERE CartID = {cart}")
-    End Function
-
     <Fact>
     Public Sub SubmitWithoutChoiceIsRefused()
         Dim cart As Integer = _site.NewCart()
@@ -21,7 +17,7 @@ Public Class SubmitTests
 
         Assert.Contains("1 error(s) found.", browser.Html)
         Assert.Contains("'Online', 'Fax', or 'Mail' is a required selection.", browser.Html)
-        Assert.Equal("none|||||", SavedStep3(cart))
+        Assert.Equal("none|||||", _site.SavedStep3(cart))
     End Sub
 
     <Fact>
@@ -30,7 +26,7 @@ Public Class SubmitTests
         Dim browser As Browser = New Browser(_site).SignIn(cart).Click("lbtnOnline").Click("btnSubmit")
 
         Assert.Contains("least one document must be uploaded if Online method is selected.", browser.Html)
-        Assert.Equal("none|||||", SavedStep3(cart))
+        Assert.Equal("none|||||", _site.SavedStep3(cart))
     End Sub
 
     <Fact>
@@ -39,13 +35,13 @@ Public Class SubmitTests
         Dim browser As Browser = New Browser(_site).SignIn(cart).Click("lbtnMail").Click("btnSubmit")
 
         Assert.Equal("/terms.aspx", browser.Location)
-        Assert.Equal($"3|U-{cart}|user{cart}|||", SavedStep3(cart))
+        Assert.Equal($"3|U-{cart}|user{cart}|||", _site.SavedStep3(cart))
 
         cart = _site.NewCart()
         browser = New Browser(_site).SignIn(cart, "/step3.aspx?scr=1&rbc=R7&slid=12&tbid=4").Click("lbtnFax2").Click("btnSubmit")
 
         Assert.Equal("/terms.aspx?scr=1&rbc=R7&slid=12&tbid=4", browser.Location)
-        Assert.StartsWith("2|", SavedStep3(cart))
+        Assert.StartsWith("2|", _site.SavedStep3(cart))
     End Sub
 
     <Fact>
