@@ -72,7 +72,7 @@ Partial Public Class mobile_Obsalia_user_step3
             End If
         Else
             ' The user is not authenticated
-            Current.Response.Redirect("~/Obsalia/Login.aspx", False)
+            Current.Response.Redirect("~/Obsalia/Login.aspx", True)
             Current.ApplicationInstance.CompleteRequest()
         End If
     End Sub

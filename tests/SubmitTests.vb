@@ -58,6 +58,18 @@ Public Class SubmitTests
     End Sub
 
     <Fact>
+    Public Sub SubmitPostedWithoutSignInSavesNothingAndGoesToLogin()
+        Dim cart As Integer = _site.NewCart()
+        Dim signedIn As Browser = New Browser(_site).SignIn(cart).Click("lbtnMail")
+        Dim stranger As New Browser(_site) With {.Response = signedIn.Response, .Html = signedIn.Html}
+
+        stranger.Click("btnSubmit")
+
+        Assert.Equal("/Obsalia/Login.aspx", stranger.Location)
+        Assert.Equal("none|||||", _site.SavedStep3(cart))
+    End Sub
+
+    <Fact>
     Public Sub BackGoesToStep2()
         Dim browser As Browser = New Browser(_site).SignIn(_site.NewCart()).Click("btnBack")
 
