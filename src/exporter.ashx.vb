@@ -12,7 +12,7 @@ Public Class Exporter
     End Property
 
     Public Sub ProcessRequest(ByVal context As HttpContext) Implements IHttpHandler.ProcessRequest
-        Dim filePath As String = context.Server.HtmlDecode(context.Session("filepath"))
+        Dim filePath As String = context.Session("filepath")
         context.Response.ContentType = MimeMapping.GetMimeMapping(filePath)
         context.Response.AddHeader("Content-Disposition", "inline; filename=""" & Path.GetFileName(filePath) & """")
         context.Response.WriteFile(filePath)

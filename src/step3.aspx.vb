@@ -504,23 +504,23 @@ Partial Public Class mobile_Obsalia_user_step3
             For Each fi As FileInfo In di.GetFiles
                 If fi.FullName.Contains("Document 1") Then
                     lbtnReceipt1.Visible = True
-                    lbtnReceipt1.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "/" & fi.Name)
+                    lbtnReceipt1.CommandArgument = _uploadRootDirectory & userStr & "/" & fi.Name
                     ibtnDeleteReceipt1.Visible = True
-                    ibtnDeleteReceipt1.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "/" & fi.Name)
+                    ibtnDeleteReceipt1.CommandArgument = _uploadRootDirectory & userStr & "/" & fi.Name
                     flReceipt1.Visible = False
                 End If
                 If fi.FullName.Contains("Document 2") Then
                     lbtnReceipt2.Visible = True
-                    lbtnReceipt2.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "/" & fi.Name)
+                    lbtnReceipt2.CommandArgument = _uploadRootDirectory & userStr & "/" & fi.Name
                     ibtnDeleteReceipt2.Visible = True
-                    ibtnDeleteReceipt2.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "/" & fi.Name)
+                    ibtnDeleteReceipt2.CommandArgument = _uploadRootDirectory & userStr & "/" & fi.Name
                     flReceipt2.Visible = False
                 End If
                 If fi.FullName.Contains("Document 3") Then
                     lbtnReceipt3.Visible = True
-                    lbtnReceipt3.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "/" & fi.Name)
+                    lbtnReceipt3.CommandArgument = _uploadRootDirectory & userStr & "/" & fi.Name
                     ibtnDeleteReceipt3.Visible = True
-                    ibtnDeleteReceipt3.CommandArgument = Server.HtmlEncode(_uploadRootDirectory & userStr & "/" & fi.Name)
+                    ibtnDeleteReceipt3.CommandArgument = _uploadRootDirectory & userStr & "/" & fi.Name
                     flReceipt3.Visible = False
                 End If
             Next
