@@ -56,7 +56,7 @@ Partial Public Class mobile_Obsalia_user_step3
 
         If Request.IsAuthenticated Then
             If Profile.CartID > 0 Then
-                Me.CartID = Int32.Parse(Profile.CartID)
+                Me.CartID = Profile.CartID
             Else
                 Current.Response.Redirect("rewardstatus.aspx")
             End If
