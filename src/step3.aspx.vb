@@ -456,9 +456,7 @@ Partial Public Class mobile_Obsalia_user_step3
                     If Not Directory.Exists(_uploadRootDirectory & userStr & "/") Then
                         Directory.CreateDirectory(_uploadRootDirectory & userStr & "/")
                         Dim di As New DirectoryInfo(_uploadRootDirectory & userStr & "/")
-                        Dim aryFi As FileInfo() = di.GetFiles()
-                        Dim fi As FileInfo
-                        For Each fi In aryFi
+                        For Each fi As FileInfo In di.GetFiles()
                             If fi.FullName.Contains("Document " & docNumber.ToString) Then
                                 fi.Delete()
                             End If
@@ -466,9 +464,7 @@ Partial Public Class mobile_Obsalia_user_step3
                         uploadControl.SaveAs(_uploadRootDirectory & userStr & "/" & fileStr)
                     Else
                         Dim di As New DirectoryInfo(_uploadRootDirectory & userStr & "/")
-                        Dim aryFi As FileInfo() = di.GetFiles()
-                        Dim fi As FileInfo
-                        For Each fi In aryFi
+                        For Each fi As FileInfo In di.GetFiles()
                             If fi.FullName.Contains("Document " & docNumber.ToString) Then
                                 fi.Delete()
                             End If
